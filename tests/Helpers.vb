@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports Xunit
 
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -10,6 +11,17 @@ Imports System.Reflection
 Friend Module Helpers
     ''' <summary>The repository's stubs/ folder, beside tests/.</summary>
     Friend ReadOnly StubsFolder As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs"))
+
+    ''' <summary>Opens the main window of the "installer" or the "uninstaller".</summary>
+    Friend Function Shown(program As String) As Form
+        Dim form As Form = If(program = "installer", New esmp_installer.Form1(), New esmp_uninstaller.Form1())
+        form.Show()
+        Return form
+    End Function
+
+    Friend Sub Click(form As Form, button As String)
+        CType(form.Controls(button), Button).PerformClick()
+    End Sub
 
     ''' <summary>Makes an empty folder and makes it the working folder, standing for drive C:.</summary>
     Friend Function NewDrive() As String
@@ -25,10 +37,31 @@ Friend Module Helpers
         GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {e})
     End Sub
 
-    ''' <summary>Runs a program to its end, or for 30 seconds at most.</summary>
-    Friend Sub Run(program As String, args As String)
+    ''' <summary>Runs a program for 30 seconds at most, and returns its exit code (-1 if stopped).</summary>
+    Friend Function Run(program As String, args As String) As Integer
         Dim p = Process.Start(New ProcessStartInfo(program, args) With {.UseShellExecute = False})
-        If Not p.WaitForExit(30000) Then p.Kill()
+        If p.WaitForExit(30000) Then Return p.ExitCode
+        p.Kill()
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Starts an uninstaller exe in the drive folder as its own process, with stubs/ on PATH,
+    ''' clicks Uninstall and, once "Done" shows, OK, and waits for the process to end.
+    ''' </summary>
+    Friend Sub RunUninstaller(drive As String, exe As String)
+        Application.DoEvents() ' lets the host take down the windows of the forms that earlier tests closed
+        Dim start As New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .WorkingDirectory = drive}
+        start.EnvironmentVariables("PATH") = StubsFolder & ":" & start.EnvironmentVariables("PATH")
+        Dim uninstaller = Process.Start(start)
+        Try
+            Run("xdotool", "search --sync --onlyvisible --name ^Uninstall$ mousemove --window %1 20 10 click 1")
+            Assert.Equal(0, Run("xdotool", "search --sync --onlyvisible --name ^Done$"))
+            Run("xdotool", "search --sync --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")
+            Assert.True(uninstaller.WaitForExit(10000))
+        Finally
+            If Not uninstaller.HasExited Then uninstaller.Kill()
+        End Try
     End Sub
 End Module
 

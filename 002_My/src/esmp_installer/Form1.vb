@@ -182,6 +182,8 @@ Public Class Form1
 
                 End If
                 MsgBox("ES-Music Player successfuly installed", MsgBoxStyle.Information, "Done")
+                ButtonH1.Enabled = True
+                ButtonD2.Enabled = True
             Else
                 Try
                     My.Computer.FileSystem.CreateDirectory("C:\Program Files\ES-Music")
