@@ -66,8 +66,8 @@ Friend Module Helpers
 End Module
 
 ''' <summary>
-''' Answers the message boxes shown while it lives, in turn, with the given button texts (closing those
-''' left over), and keeps each box's "title: text".
+''' Answers the message boxes shown while it lives, in turn, with the given button texts (closing
+''' those left over), and keeps each box's "title: text".
 ''' </summary>
 Friend Class MsgBoxAnswers
     Implements IDisposable
