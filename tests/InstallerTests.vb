@@ -85,11 +85,24 @@ Public Class InstallerTests
         End Try
     End Sub
 
-    ''' <summary>A file standing where the ES-Music folder would be created: Retry tries again, Cancel closes.</summary>
-    <Fact>
-    Public Sub FailedInstallAsksToRetryOrCancel()
+    ''' <summary>
+    ''' A file standing where the ES-Music folder would be created, or a folder standing where an
+    ''' existing one's player exe would be written: Retry tries again, Cancel closes.
+    ''' </summary>
+    <Theory>
+    <InlineData(False, False)>
+    <InlineData(False, True)>
+    <InlineData(True, True)>
+    Public Sub FailedInstallAsksToRetryOrCancel(x86 As Boolean, existing As Boolean)
         NewDrive()
-        File.WriteAllText("C:\Program Files\ES-Music", "")
+        Dim folder = If(x86, "C:\Program Files (x86)\ES-Music", "C:\Program Files\ES-Music")
+        If x86 Then Directory.CreateDirectory("C:\Program Files (x86)")
+        If existing Then
+            Directory.CreateDirectory(folder)
+            Directory.CreateDirectory(folder & "\ES-Music Player.exe")
+        Else
+            File.WriteAllText(folder, "")
+        End If
         Dim form = Shown("installer")
         Using boxes As New MsgBoxAnswers("Retry", "Cancel")
             Click(form, "ButtonD1")

@@ -2,9 +2,10 @@ Imports System.Runtime.InteropServices
 
 Namespace IWshRuntimeLibrary
 ''' <summary>
-''' Guid and DispIds must match the Windows Script Host shortcut interface.
+''' Guid and DispIds must match the Windows Script Host shortcut interface. Calls go through
+''' IDispatch by DispId, so only the members used are listed.
 ''' </summary>
-<ComImport(), System.Reflection.DefaultMember("FullName"), Guid("F935DC23-1CF0-11D0-ADB9-00C04FD58A0B")> _
+<ComImport(), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), System.Reflection.DefaultMember("FullName"), Guid("F935DC23-1CF0-11D0-ADB9-00C04FD58A0B")> _
 Public Interface IWshShortcut
     <DispId(0)> _
     ReadOnly Property FullName() As String

@@ -114,6 +114,11 @@ Public Class Form1
                     ButtonH1.Enabled = True
                     ButtonD2.Enabled = True
                 Catch ex As Exception
+                    If MsgBox("Error occured while trying to install ES-Music Player, Please Close ES-Music Player then Retry", MsgBoxStyle.RetryCancel) = MsgBoxResult.Retry Then
+                        ButtonD1.PerformClick()
+                    Else
+                        Me.Close()
+                    End If
                 End Try
             Else
                 Try
@@ -159,31 +164,39 @@ Public Class Form1
         Else
             ' Same steps as the (x86) branch, but aimed at "C:\Program Files\ES-Music".
             If My.Computer.FileSystem.DirectoryExists("C:\Program Files\ES-Music") Then
-                File.WriteAllBytes("C:\Program Files\ES-Music\ES-Music Player.exe", My.Resources.ES_Music_Player)
-                File.WriteAllBytes("C:\Program Files\ES-Music\Interop.WMPLib.dll", My.Resources.Interop_WMPLib)
-                File.WriteAllBytes("C:\Program Files\ES-Music\AxInterop.WMPLib.dll", My.Resources.AxInterop_WMPLib)
-                File.WriteAllBytes("C:\Program Files\ES-Music\esmp_uninstaller.exe", My.Resources.esmp_uninstaller)
-                If CheckBox2.Checked = True And CheckBox1.Checked = True Then
-                    Dim shell As WshShell = New WshShell
-                    Dim DesktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-                    Dim MyShortcut As IWshShortcut = shell.CreateShortcut(DesktopPath + "\" + "ES-Music Player" + ".lnk")
-                    MyShortcut.TargetPath = "C:\Program Files\ES-Music\ES-Music Player.exe"
-                    MyShortcut.Save()
-                    Process.Start("C:\Program Files\ES-Music\ES-Music Player.exe")
+                Try
+                    File.WriteAllBytes("C:\Program Files\ES-Music\ES-Music Player.exe", My.Resources.ES_Music_Player)
+                    File.WriteAllBytes("C:\Program Files\ES-Music\Interop.WMPLib.dll", My.Resources.Interop_WMPLib)
+                    File.WriteAllBytes("C:\Program Files\ES-Music\AxInterop.WMPLib.dll", My.Resources.AxInterop_WMPLib)
+                    File.WriteAllBytes("C:\Program Files\ES-Music\esmp_uninstaller.exe", My.Resources.esmp_uninstaller)
+                    If CheckBox2.Checked = True And CheckBox1.Checked = True Then
+                        Dim shell As WshShell = New WshShell
+                        Dim DesktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+                        Dim MyShortcut As IWshShortcut = shell.CreateShortcut(DesktopPath + "\" + "ES-Music Player" + ".lnk")
+                        MyShortcut.TargetPath = "C:\Program Files\ES-Music\ES-Music Player.exe"
+                        MyShortcut.Save()
+                        Process.Start("C:\Program Files\ES-Music\ES-Music Player.exe")
 
-                ElseIf CheckBox2.Checked = True And CheckBox1.Checked = False Then
-                    Process.Start("C:\Program Files\ES-Music\ES-Music Player.exe")
-                ElseIf CheckBox2.Checked = False And CheckBox1.Checked = True Then
-                    Dim shell As WshShell = New WshShell
-                    Dim DesktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-                    Dim MyShortcut As IWshShortcut = shell.CreateShortcut(DesktopPath + "\" + "ES-Music Player" + ".lnk")
-                    MyShortcut.TargetPath = "C:\Program Files\ES-Music\ES-Music Player.exe"
-                    MyShortcut.Save()
+                    ElseIf CheckBox2.Checked = True And CheckBox1.Checked = False Then
+                        Process.Start("C:\Program Files\ES-Music\ES-Music Player.exe")
+                    ElseIf CheckBox2.Checked = False And CheckBox1.Checked = True Then
+                        Dim shell As WshShell = New WshShell
+                        Dim DesktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+                        Dim MyShortcut As IWshShortcut = shell.CreateShortcut(DesktopPath + "\" + "ES-Music Player" + ".lnk")
+                        MyShortcut.TargetPath = "C:\Program Files\ES-Music\ES-Music Player.exe"
+                        MyShortcut.Save()
 
-                End If
-                MsgBox("ES-Music Player successfuly installed", MsgBoxStyle.Information, "Done")
-                ButtonH1.Enabled = True
-                ButtonD2.Enabled = True
+                    End If
+                    MsgBox("ES-Music Player successfuly installed", MsgBoxStyle.Information, "Done")
+                    ButtonH1.Enabled = True
+                    ButtonD2.Enabled = True
+                Catch ex As Exception
+                    If MsgBox("Error occured while trying to install ES-Music Player, Please Close ES-Music Player then Retry", MsgBoxStyle.RetryCancel) = MsgBoxResult.Retry Then
+                        ButtonD1.PerformClick()
+                    Else
+                        Me.Close()
+                    End If
+                End Try
             Else
                 Try
                     My.Computer.FileSystem.CreateDirectory("C:\Program Files\ES-Music")
