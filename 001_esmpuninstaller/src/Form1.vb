@@ -116,10 +116,10 @@ Public Class Form1
         End Try
 
         MsgBox("ES-Music Player uninstalled on you computer", vbInformation, "Done")
-        ' A running program cannot delete its own file. cmd first runs one ping that waits up to
-        ' 3000 ms, giving this process time to exit. Only then does Del remove the uninstaller.
-        ' The path is quoted because it may contain spaces.
-        Process.Start("cmd.exe", "/C ping 1.1.1.1 -n 1 -w 3000 > Nul & Del """ & Application.ExecutablePath & """")
+        ' A running program cannot delete its own file. cmd first pings this machine four times,
+        ' one second apart, giving this process about 3 s to exit. Only then does Del remove the
+        ' uninstaller. The path is quoted because it may contain spaces.
+        Process.Start("cmd.exe", "/C ping 127.0.0.1 -n 4 > Nul & Del """ & Application.ExecutablePath & """")
         Application.Exit()
     End Sub
 End Class
