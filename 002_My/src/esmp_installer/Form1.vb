@@ -149,7 +149,7 @@ Public Class Form1
                     MsgBox("ES-Music Player successfuly installed", MsgBoxStyle.Information, "Done")
                     ButtonH1.Enabled = True
                     ButtonD2.Enabled = True
-                Catch exex As Exception
+                Catch ex As Exception
                     ' Retry runs the whole Install handler again through PerformClick, nested
                     ' inside this call. If the folder was created before the failure, the retry
                     ' takes the existing-folder branch above.
@@ -224,7 +224,7 @@ Public Class Form1
                     MsgBox("ES-Music Player successfuly installed", MsgBoxStyle.Information, "Done")
                     ButtonH1.Enabled = True
                     ButtonD2.Enabled = True
-                Catch exl As Exception
+                Catch ex As Exception
                     If MsgBox("Error occured while trying to install ES-Music Player, Please Close ES-Music Player then Retry", MsgBoxStyle.RetryCancel) = MsgBoxResult.Retry Then
                         ButtonD1.PerformClick()
                     Else
