@@ -101,8 +101,7 @@ Public Class Form1
         Catch ex As Exception
 
 
-            Dim sure As Boolean = (MsgBox("Please Close ES-Music Player and click Retry", vbRetryCancel, "Error") = MsgBoxResult.Retry)
-            If sure Then
+            If MsgBox("Please Close ES-Music Player and click Retry", vbRetryCancel, "Error") = MsgBoxResult.Retry Then
                 ' PerformClick runs this handler again as a nested call, and each further Retry
                 ' nests one level deeper.
                 ButtonD1.PerformClick()
